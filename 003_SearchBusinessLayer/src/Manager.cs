@@ -104,6 +104,29 @@ namespace Search.BusinessLayer
             return _items;
         }
 
+        public ArrayList GetItemsKvalif(string proc)
+        {
+            _items = new ArrayList();
+            dt = DataGateWay.Instance.OleDbDataTable(proc);
+            foreach (DataRow row in dt.Rows)
+            {
+                _items.Add(new cmbItems(row[0].ToString(), row[0].ToString()));
+            }
+            return _items;
+        }
+
+        public ArrayList GetItemsDate(string proc)
+        {
+            _items = new ArrayList();
+            dt = DataGateWay.Instance.OleDbDataTable(proc);
+            foreach (DataRow row in dt.Rows)
+            {
+                string date = Convert.ToDateTime(row[0]).ToShortDateString();
+                _items.Add(new cmbItems(date, date));
+            }
+            return _items;
+        }
+
         public List<DataSearch> SearchResult(sqlQuery _sqlQuery, PrgBar prgBar)
         {
             _prgBar = prgBar;
@@ -260,6 +283,12 @@ namespace Search.BusinessLayer
         }
 
         public DataTable tbl(string proc)
+        {
+            _tbl = DataGateWay.Instance.OleDbDataTable(proc);
+            return _tbl;
+        }
+
+        public DataTable tblSearchResult(string proc)
         {
             _tbl = DataGateWay.Instance.OleDbDataTable(proc);
             return _tbl;

@@ -80,7 +80,7 @@ namespace Search.BusinessLayer
 
         private void ReleaseExcel(object excel)
         {
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(excel);
+            if (System.Runtime.InteropServices.Marshal.IsComObject(excel)) System.Runtime.InteropServices.Marshal.ReleaseComObject(excel);
             GC.GetTotalMemory(true);
         }
     }

@@ -1,6 +1,5 @@
 using System;
 using System.Linq;
-using Search.DataAccessLayer;
 using Search.Entities;
 using System.Data.OleDb;
 
