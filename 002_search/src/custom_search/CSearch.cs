@@ -735,7 +735,7 @@ namespace custom_search
 					if(listView.SelectedItems.Count > 0) 
 					{
 						CListViewItem item = (CListViewItem)listView.SelectedItems[0];
-						OnListViewRowDblClick(currentChildForm,item.Text,item.TreeNodeTag,item.Tag.ToString(),item.ControlId);
+						OnListViewRowDblClick(currentChildForm,item.Text,item.TreeNodeTag,Convert.ToString(item.Tag),item.ControlId);
 					}
 				}
 			}
@@ -754,73 +754,6 @@ namespace custom_search
 		}
 		#endregion
 	}
-  
-  #region borderpane class
-  /// <summary>
-  /// Frames one child inside a 3-pixel margin on every side and recomputes the frame on each
-  /// resize.
-  /// </summary>
-  class CBorderPane:System.Windows.Forms.UserControl
-  {
-    private const string LISTVIEW_TEMPLATE_CTRL = "bravitix.ListViewTemplate";
-    private const int BORDER_WIDTH  = 3;
-    private const int COLUMN_WIDTH  = 250;
-    private int borderDoubleWidth   = 6;
-    private Control containerPane   = null;
-    public CBorderPane(Control userControl)
-    {
-      containerPane = userControl;
-      this.Controls.Add(containerPane);
-      this.SetStyle(System.Windows.Forms.ControlStyles.DoubleBuffer, true);
-      this.SetStyle(System.Windows.Forms.ControlStyles.AllPaintingInWmPaint, true);
-      this.TabStop = false;
-    }
-    /// <summary>
-    /// Example: a 200x100 pane places containerPane at (3,3) with size 194x94. For a child whose
-    /// full type name equals LISTVIEW_TEMPLATE_CTRL, every column except the last two takes the
-    /// first column's width.
-    /// </summary>
-    protected override void OnResize(EventArgs e)
-    {
-      try
-      {
-        this.SuspendLayout();
-        containerPane.SuspendLayout();
-        Control.ControlCollection cntrlCol = containerPane.Controls;
-        if (containerPane != null)
-        {
-          Size sizeOfHost = this.Size;
-          containerPane.Location = new Point(BORDER_WIDTH,BORDER_WIDTH);
-          containerPane.Size = new Size(sizeOfHost.Width  - borderDoubleWidth,
-                                        sizeOfHost.Height - borderDoubleWidth);
-          foreach(Control cntrl in cntrlCol)
-          {
-            if(cntrl.GetType().ToString().Equals(LISTVIEW_TEMPLATE_CTRL))
-            {
-              int columnCount = ((ListViewTemplate)cntrl).Columns.Count;
-              if(columnCount > 0)
-              {
-                for (int i=0;i<columnCount-2;i++)
-                {
-                  ((ListViewTemplate)cntrl).Columns[i].Width = ((ListViewTemplate)cntrl).Columns[0].Width;
-                }
-                ((ListViewTemplate)cntrl).Invalidate();
-              }
-
-            }
-          }
-        }
-        base.OnResize(e);
-        containerPane.ResumeLayout();
-        this.ResumeLayout();
-      }
-      catch(Exception ex)
-      {
-        ex.ToString();
-      }
-    }
-  }
-  #endregion
   
   #region CResizeBarControl class
   /// <summary>
@@ -1031,45 +964,6 @@ namespace custom_search
   }
   #endregion
 
-  #region CListViewItem
-  /// <summary>
-  /// List row that also carries a node tag and a control id, both starting empty rather than null.
-  /// Tag holds the node ID only on rows built by AddToTheList.
-  /// </summary>
-  public class CListViewItem:System.Windows.Forms.ListViewItem
-  {
-    private string nodeTag;
-    private string id;
-    public string TreeNodeTag
-    {
-      get
-      {
-        return this.nodeTag;
-      }
-      set
-      {
-        this.nodeTag = value;
-      }
-    }
-    public string ControlId
-    {
-      get
-      {
-        return this.id;
-      }
-      set
-      {
-        this.id = value;
-      }
-    }
-    public CListViewItem()
-    {
-      this.nodeTag  = string.Empty;
-      this.id       = string.Empty;
-    }
-
-  }
-  #endregion
   #region ListViewTemplate class
   /// <summary>
   /// List view that can mirror its layout right to left and can stretch its last column on every
