@@ -1,9 +1,12 @@
 using Common;
 using Lucene.Net.Analysis;
+using Lucene.Net.Analysis.Core;
 using Lucene.Net.Documents;
 using Lucene.Net.Index;
-using Lucene.Net.QueryParsers;
+using Lucene.Net.QueryParsers.Classic;
 using Lucene.Net.Search;
+using Lucene.Net.Store;
+using Lucene.Net.Util;
 using System;
 using System.Collections.Generic;
 using System.Configuration;
@@ -33,9 +36,9 @@ namespace Search
 
         private static void BeginSearch()
         {
-            IndexSearcher searcher = new IndexSearcher(path);
-            Analyzer analyzer = new WhitespaceAnalyzer();
-            QueryParser parser = new QueryParser("Contents", analyzer);
+            IndexSearcher searcher = new IndexSearcher(DirectoryReader.Open(FSDirectory.Open(path)));
+            Analyzer analyzer = new WhitespaceAnalyzer(LuceneVersion.LUCENE_48);
+            QueryParser parser = new QueryParser(LuceneVersion.LUCENE_48, "Contents", analyzer);
 
             while (true)
             {
@@ -47,16 +50,16 @@ namespace Search
                     Query query = parser.Parse(line);
                     Console.Out.WriteLine("Searching for: " + query.ToString());
 
-                    Hits hits = searcher.Search(query);
-                    Console.Out.WriteLine(hits.Length() + " total matching documents");
+                    ScoreDoc[] hits = searcher.Search(query, int.MaxValue).ScoreDocs;
+                    Console.Out.WriteLine(hits.Length + " total matching documents");
 
                     const int HITS_PER_PAGE = 10;
-                    for (int start = 0; start < hits.Length(); start += HITS_PER_PAGE)
+                    for (int start = 0; start < hits.Length; start += HITS_PER_PAGE)
                     {
-                        int end = System.Math.Min(hits.Length(), start + HITS_PER_PAGE);
+                        int end = System.Math.Min(hits.Length, start + HITS_PER_PAGE);
                         for (int i = start; i < end; i++)
                         {
-                            Document doc = hits.Doc(i);
+                            Document doc = searcher.Doc(hits[i].Doc);
                             string id = doc.Get("AlbumId");
                             if (id != null)
                             {
@@ -73,7 +76,7 @@ namespace Search
                             }
                         }
 
-                        if (hits.Length() > end)
+                        if (hits.Length > end)
                         {
                             Console.Out.Write("more (y/n) ? ");
                             line = Console.ReadLine();
@@ -89,7 +92,7 @@ namespace Search
                     break;
                 }
             }
-            searcher.Close();
+            searcher.IndexReader.Dispose();
         }
 
         private static void BeginIndex()
@@ -97,12 +100,12 @@ namespace Search
             DateTime start = DateTime.Now;
             try
             {
-                IndexWriter writer = new IndexWriter(INDEX_DIR, new WhitespaceAnalyzer(), true, Lucene.Net.Index.IndexWriter.MaxFieldLength.UNLIMITED);
+                IndexWriter writer = new IndexWriter(FSDirectory.Open(INDEX_DIR.FullName), new IndexWriterConfig(LuceneVersion.LUCENE_48, new WhitespaceAnalyzer(LuceneVersion.LUCENE_48)) { OpenMode = OpenMode.CREATE });
                 Console.Out.WriteLine("Indexing to directory '" + INDEX_DIR + "'...");
                 IndexAlbums(writer);
                 Console.Out.WriteLine("Optimizing...");
-                writer.Optimize();
-                writer.Close();
+                writer.ForceMerge(1);
+                writer.Dispose();
 
                 DateTime end = DateTime.Now;
                 Console.Out.WriteLine((long)(end - start).TotalMilliseconds + " total milliseconds");
