@@ -103,8 +103,8 @@ namespace search
 		{
 			// Handles the ranking paste button, which is also wired to that button's TextChanged.
 			// Pasted lines become space-separated entries in val1, paired by index with the draws
-			// already in kjData. Unlike butPaste, square brackets are not removed here, so they
-			// stay in the text passed on.
+			// already in kjData. The ranking box keeps the square brackets; the statistics get the
+			// rankings without them, as in butPaste.
 			filter.common.filtercom fcom = new filter.common.filtercom();
 			filter.common.funclass fclass = new filter.common.funclass();
 			string fid = "sortsData";
@@ -132,7 +132,7 @@ namespace search
 					fcom.filterData(this ,fid,myArr1,0);
 				}
 				//处理统计
-				dealWiths(sfid,val1);
+				dealWiths(sfid,val1.Replace("[","").Replace("]",""));
 			}
 		}
 		/// <summary>
@@ -394,10 +394,10 @@ namespace search
 			string wdww = fcom.getFormControlsVal(this,"dw");
 			string ndww = fcom.getFormControlsVal(this,"bdw");
 			string wn = fcom.getFormControlsVal(this,"wshu");
-			// A blank spec gets a default: "1-10" in unpositioned mode, and "1|10-1|10-1|10" in
+			// A blank spec gets a default: "1|10" in unpositioned mode, and "1|10-1|10-1|10" in
 			// positioned mode, which has one '-' part per group and so covers up to three groups.
 			if(wn.Trim().Length==0){
-				wn = "1-10";
+				wn = "1|10";
 				if(wdww.Equals("1")){
 					wn = "1|10-1|10-1|10";
 				}
@@ -450,7 +450,7 @@ namespace search
 							// "53".
 							string[] wi = wn.Split(new char[]{','});
 							for (int j = 0; j < wi.Length; j++) {
-								if(wi[j].IndexOf("-")>=0){
+								if(wi[j].IndexOf("|")>=0){
 									string[] wi1 = wi[j].Split(new char[]{'|'});
 									for(int k=int.Parse(wi1[0])-1;k<=int.Parse(wi1[1])-1;k++){
 										yval1.Add(rdate[k].ToString());
