@@ -65,14 +65,14 @@ namespace Search.Data
         #region "Sql"
 
         /// <summary>
-        /// Disconnecting an open connection first makes the null check pass, so a new connection is
-        /// opened from the current ConnectionString and a changed string takes effect on the next
-        /// call.
+        /// Disconnecting an open connection first, and passing over one that failed to open, makes a
+        /// new connection from the current ConnectionString, so a changed string takes effect on the
+        /// next call.
         /// </summary>
         public void OleDbConnect()
         {
             OleDbDisconnect();
-            if (_OleDbConn == null)
+            if (_OleDbConn == null || _OleDbConn.State != ConnectionState.Open)
             {
                 _OleDbConn = new OleDbConnection(this.ConnectionString);
                 _OleDbConn.Open();

@@ -137,10 +137,8 @@ CREATE TABLE search_Query_Items (QueryId INT, Item0 TEXT, Item1 TEXT, Item2 TEXT
             Assert.Equal("База данных не найдена или не может быть открыта!", Manager.Instance.DbOpen());
             Assert.False(File.Exists(Path.Combine(Folder, "missing.db")));
 
-            // DataGateWay keeps a connection that failed to open and never opens another: drop it
-            // so that the other tests get a fresh one.
-            typeof(DataGateWay).GetField("_OleDbConn", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).SetValue(null, null);
             Manager.Instance.SetConnectionString(conn);
+            Assert.Equal("База данных подключена!", Manager.Instance.DbOpen());
         }
 
         [Fact]
