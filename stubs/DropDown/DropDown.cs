@@ -117,8 +117,11 @@ namespace AT.STO.UI.Win
 
         public void ShowDropDown()
         {
-            _host.Size = _control.Size;
+            Size size = _control.Size;
+            _host.Size = size;
             _popup.Show(this, new Point(0, Height));
+            _control.Size = new Size(size.Width, size.Height - 1);
+            _control.Size = size;
             _control.Focus();
         }
 

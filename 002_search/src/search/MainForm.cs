@@ -425,7 +425,7 @@ namespace Search
                     derivedTreeCombo.Value = null;
                     cmbOperation.SelectedIndex = -1;
                     txtValue.Text = null;
-                    dateValue.Text = null;
+                    dateValue.Text = string.Empty;
                     cmbValue.SelectedIndex = -1;
                     cmbValue.Visible = false;
                     dateValue.Visible = false;
