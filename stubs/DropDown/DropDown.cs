@@ -112,6 +112,8 @@ namespace AT.STO.UI.Win
                 _value = value;
                 _box.Text = value != null ? value.ToString() : string.Empty;
                 if (value != null) _control.Value = value;
+                // A cleared box lets the same tree node be chosen again.
+                else if (_control is TreeView) (_control as TreeView).SelectedNode = null;
             }
         }
 

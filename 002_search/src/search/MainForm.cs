@@ -104,7 +104,7 @@ namespace Search
             this.listView1.View = System.Windows.Forms.View.Details;
             this.listView1.LabelEdit = false;
             this.listView1.AllowColumnReorder = true;
-            this.listView1.FullRowSelect = false;
+            this.listView1.FullRowSelect = true; // Mono: иначе щелчок по строке её не выделяет
             this.listView1.GridLines = true;
             this.listView1.Scrollable = true;
             System.Windows.Forms.ImageList imgList = new ImageList();
@@ -313,11 +313,15 @@ namespace Search
         #region listView1_ItemSelectionChanged
         private void listView1_ItemSelectionChanged(object sender, ListViewItemSelectionChangedEventArgs e)
         {
-            e.Item.Remove();
-            if (listView1.Items.Count < 8)
+            // Mono: строка удаляется после того, как ListView закончит её выделение
+            BeginInvoke(new MethodInvoker(delegate
             {
-                ListViewClear();
-            }
+                e.Item.Remove();
+                if (listView1.Items.Count < 8)
+                {
+                    ListViewClear();
+                }
+            }));
         }
         #endregion
 
@@ -424,6 +428,7 @@ namespace Search
                     #region ОЧИСТКА Контроллов
                     derivedTreeCombo.Value = null;
                     cmbOperation.SelectedIndex = -1;
+                    cmbOperation.SelectedIndex = -1; // Mono: первое -1 у списка с DataSource выбирает элемент 0
                     txtValue.Text = null;
                     dateValue.Text = string.Empty;
                     cmbValue.SelectedIndex = -1;
