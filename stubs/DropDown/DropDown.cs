@@ -94,6 +94,7 @@ namespace AT.STO.UI.Win
             _popup.Items.Add(_host);
             _control.ValueChanged += Control_ValueChanged;
             _control.FinishEditing += delegate { _popup.Close(); };
+            _popup.Closed += delegate { _box.Focus(); };
         }
 
         public TControl DropDownControl
