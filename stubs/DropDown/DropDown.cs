@@ -94,6 +94,7 @@ namespace AT.STO.UI.Win
             _popup.Items.Add(_host);
             _control.ValueChanged += Control_ValueChanged;
             _control.FinishEditing += delegate { _popup.Close(); };
+            // Under Mono the keyboard reaches no control after the pop-up closes unless one takes focus.
             _popup.Closed += delegate { _box.Focus(); };
         }
 
@@ -123,6 +124,7 @@ namespace AT.STO.UI.Win
             Size size = _control.Size;
             _host.Size = size;
             _popup.Show(this, new Point(0, Height));
+            // Under Mono the hosted control lays itself out again only on a resize.
             _control.Size = new Size(size.Width, size.Height - 1);
             _control.Size = size;
             _control.Focus();
