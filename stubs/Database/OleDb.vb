@@ -65,7 +65,7 @@ Namespace System.Data.OleDb
     Public Class OleDbCommand
         Implements IDisposable
 
-        Private _connection As OleDbConnection
+        Friend _connection As OleDbConnection
         Private _parameters As New OleDbParameterCollection()
         Private _commandType As CommandType = CommandType.Text
 
