@@ -145,6 +145,9 @@ Public Class WebTests
 		Assert.Equal("Book 01|Auth|S|4", browser.Rows()(0))
 		browser.Post("", "", "", "__EVENTTARGET", browser.Link("BookName"))
 		Assert.Equal("Poems|Lee|Lit|3", browser.Rows()(0))
+		browser.Post("", "", "", "__EVENTTARGET", browser.Link("&gt;"))
+		browser.Post("", "", "Net", "SearchBtn", "Search")
+		Assert.Equal({"O'Reilly Basics|Tim O'Brien|Net|1", "C# Guide|Jones|Net|2"}, browser.Rows())
 	End Sub
 
 	<Fact>

@@ -79,6 +79,7 @@ Public Class AdvSearch
 			sqlstr += " and Series like '%" & txtSeries.Text.ToString.Trim.Replace("'", "''") & "%' "
 		End If
 		Session("sqlstr") = sqlstr
+		ResultGrid.CurrentPageIndex = 0
 		BindGrid()
 	End Sub
 
