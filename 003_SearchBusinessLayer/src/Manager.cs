@@ -70,7 +70,7 @@ namespace Search.BusinessLayer
             }
             catch
             {
-                DataGateWay.Instance.ConnectionString = ConfigurationManager.ConnectionStrings["conn"].ToString();
+                DataGateWay.Instance.ConnectionString = ConfigurationManager.ConnectionStrings["conn"].ToString().Replace("Data Source=", "Data Source=" + System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData));
                 return "База данных не найдена или не может быть открыта!";
             }
             finally

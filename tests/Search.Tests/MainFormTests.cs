@@ -370,7 +370,7 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
             {
                 MainForm form = Open();
                 string current = Manager.Instance.GetConnectionString(), other = Db("other.db", "DELETE FROM tblOD1 WHERE Id > 2;");
-                string shown = null, wrong = null, right = null;
+                string shown = null, wrong = null, restored = null, right = null;
                 Next(settings =>
                 {
                     TextBox text = F<TextBox>(settings, "txtConn");
@@ -378,6 +378,7 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
                     text.Text = "Data Source=" + Path.Combine(Folder, "missing.db");
                     F<Button>(settings, "btnConnect").PerformClick();
                     wrong = F<Label>(settings, "lblStatus").Text;
+                    restored = Manager.Instance.GetConnectionString();
                     text.Text = other;
                     F<Button>(settings, "btnConnect").PerformClick();
                     right = F<Label>(settings, "lblStatus").Text;
@@ -385,6 +386,7 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
                 Menu(form, "mnuTools");
                 Assert.Equal(current, shown);
                 Assert.Equal("База данных не найдена или не может быть открыта!", wrong);
+                Assert.Equal(current, restored);
                 Assert.Equal("База данных подключена!", right);
                 Assert.Equal(2, Tree(form).Nodes[0].Nodes.Count);
             });
