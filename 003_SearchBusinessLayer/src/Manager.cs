@@ -27,6 +27,7 @@ namespace Search.BusinessLayer
         private ArrayList _items;
         private DataSet _dsSearchResult;
         private DataTable _tbl;
+        private string _conn;
 
         // Singleton pattern
         public static Manager Instance
@@ -45,8 +46,8 @@ namespace Search.BusinessLayer
         private Manager()
         {
             string appData = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData);
-            string conn = ConfigurationManager.ConnectionStrings["conn"].ConnectionString.Replace("Data Source=", "Data Source=" + appData);
-            DataGateWay.Instance.ConnectionString = conn;
+            _conn = ConfigurationManager.ConnectionStrings["conn"].ConnectionString.Replace("Data Source=", "Data Source=" + appData);
+            DataGateWay.Instance.ConnectionString = _conn;
         }
 
         public string GetConnectionString()
@@ -70,7 +71,7 @@ namespace Search.BusinessLayer
             }
             catch
             {
-                DataGateWay.Instance.ConnectionString = ConfigurationManager.ConnectionStrings["conn"].ToString().Replace("Data Source=", "Data Source=" + System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData));
+                DataGateWay.Instance.ConnectionString = _conn;
                 return "База данных не найдена или не может быть открыта!";
             }
             finally
