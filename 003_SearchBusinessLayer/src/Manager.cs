@@ -152,7 +152,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _FAMILY.Add(Reader.FAMILY(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
 
             query = @"SELECT m.NUM, pm.NAME AS [MOTHER] FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
@@ -161,7 +161,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _MOTHER.Add(Reader.MOTHER(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
 
             query = @"SELECT f.NUM, pf.NAME AS [FATHER] FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
@@ -170,7 +170,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _FATHER.Add(Reader.FATHER(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
 
             query = @"SELECT ttu.NUM, tu.NAME AS [TUVZ] FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
@@ -179,7 +179,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _TUVZ.Add(Reader.TUVZ(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
 
             query = @"SELECT tvu.NUM, vu.NAME AS [VUVZ] FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
@@ -188,7 +188,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _VUVZ.Add(Reader.VUVZ(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
 
             query = @"SELECT td.NUM, d.NAME AS [DIA] FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
@@ -197,7 +197,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _DIA.Add(Reader.DIA(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
 
             query = @"SELECT tsd.NUM, sd.NAME AS [SubDIA] FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
@@ -206,7 +206,7 @@ namespace Search.BusinessLayer
 
             reader = DataGateWay.Instance.OleDbExecuteReader(query);
             while (reader.Read()) _SubDIA.Add(Reader.SubDIA(reader));
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
             
 
             _prgBar.ProgressBarMax = int.Parse((DataGateWay.Instance.OleDbExecuteScalar(@"SELECT Count(kk.NUM) FROM [SELECT k.NUM  " +
@@ -230,7 +230,7 @@ namespace Search.BusinessLayer
                 _DataSearchSearch.Add(_DataSearch);
                 if (ProgressBar != null) ProgressBar(new object(), new EventArgs());//Отправить событие PrgBar
             }
-            if (reader != null) reader = null;
+            if (reader != null) { reader.Close(); reader = null; }
             return _DataSearchSearch;
         }
 
@@ -266,7 +266,7 @@ namespace Search.BusinessLayer
             query = @"SELECT tvu.NUM, vu.NAME FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
                 "(1=1)]. AS kk, TIPUVZ AS vu, tbl_TUVZ AS tvu " +
-                "WHERE (vu.NUM=tvu.TUVZ and vu.idVid=tvu.idVid and kk.NUM=tvu.NUM) ORDER BY tvu.NUM, vu.idVid";
+                "WHERE (vu.NUM=tvu.TUVZ and vu.idVid=tvu.idVid and vu.idVid<>0 and kk.NUM=tvu.NUM) ORDER BY tvu.NUM, vu.idVid";
             _dsSearchResult = DataGateWay.Instance.OleDbDataSet(_dsSearchResult, query, "tbl_KART", "tvu", "VUVZ");
 
             query = @"SELECT td.NUM, d.NAME FROM [SELECT k.NUM  " +
@@ -278,7 +278,7 @@ namespace Search.BusinessLayer
             query = @"SELECT tsd.NUM, sd.NAME FROM [SELECT k.NUM  " +
                 _sqlQuery.From + " " + _sqlQuery.Where +
                 "(1=1)]. AS kk, DIAGNOZ AS sd, tbl_DIA AS tsd " +
-                "WHERE (sd.NUM=tsd.DIA and sd.idSubDIA=tsd.idSubDIA and kk.NUM=tsd.NUM) ORDER BY tsd.NUM, sd.idSubDIA";
+                "WHERE (sd.NUM=tsd.DIA and sd.idSubDIA=tsd.idSubDIA and sd.idSubDIA<>0 and kk.NUM=tsd.NUM) ORDER BY tsd.NUM, sd.idSubDIA";
             _dsSearchResult = DataGateWay.Instance.OleDbDataSet(_dsSearchResult, query, "tbl_KART", "tsd", "SubDIA");
             return _dsSearchResult;
         }
@@ -379,6 +379,7 @@ namespace Search.BusinessLayer
                 
                 viewItems.Add(viewItem);
             }
+            reader.Close();
             return viewItems;
         }
 

@@ -34,6 +34,7 @@ namespace Search.BusinessLayer
             }
             catch (Exception x)
             {
+                ReleaseExcel(xlApp);
                 throw new Exception("Не удалось загрузить шаблон для экспорта " + _path + "\n" + x.Message);
             }
 

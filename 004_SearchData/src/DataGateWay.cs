@@ -194,7 +194,8 @@ namespace Search.Data
                 catch (Exception ex)
                 {
                     // ошибка SQL-запроса (чаще нет прав)
-                    ds.Tables[parentTable].Columns.Add("Error");
+                    if (!ds.Tables[parentTable].Columns.Contains("Error"))
+                        ds.Tables[parentTable].Columns.Add("Error");
                     // The error row goes into the parent table, not into childTable.
                     dr = ds.Tables[parentTable].NewRow();
                     dr["Error"] = ex.Message;
@@ -204,17 +205,20 @@ namespace Search.Data
             finally
             {
                 if (oda != null) oda.Dispose();
+                // закрываем подключение 
+                if (_OleDbConn.State != ConnectionState.Closed)
+                    OleDbDisconnect();
             }
             // The relation pairs column 0 of each table, so both queries must put the key first,
             // e.g. parent "SELECT Id, Name ..." and child "SELECT ParentId, ...". Adding it by
             // default also makes the parent column unique and requires each child value to exist
-            // in it, so duplicates or orphan rows throw here.
-            DataRelation relation = new DataRelation(relName, ds.Tables[parentTable].Columns[0], ds.Tables[childTable].Columns[0]);
-            ds.Relations.Add(relation);
-
-            // закрываем подключение 
-            if (_OleDbConn.State != ConnectionState.Closed)
-                OleDbDisconnect();
+            // in it, so duplicates or orphan rows throw here. A failed child query made no
+            // child table and gets no relation.
+            if (ds.Tables.Contains(childTable))
+            {
+                DataRelation relation = new DataRelation(relName, ds.Tables[parentTable].Columns[0], ds.Tables[childTable].Columns[0]);
+                ds.Relations.Add(relation);
+            }
             return ds;
         }
 
@@ -279,6 +283,7 @@ namespace Search.Data
             }
             catch(Exception ex)
             {
+                OleDbDisconnect();
                 throw new ApplicationException("Ошибка данных, " + ex.ToString());
             }
         }

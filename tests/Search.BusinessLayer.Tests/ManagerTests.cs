@@ -35,11 +35,11 @@ INSERT INTO tbl_FATHER VALUES (3, 1);
 CREATE TABLE TIPUVZ (NUM INT, idVid INT, NAME TEXT);
 INSERT INTO TIPUVZ VALUES (1, 0, 'школа'), (1, 1, 'гимназия');
 CREATE TABLE tbl_TUVZ (NUM INT, TUVZ INT, idVid INT);
-INSERT INTO tbl_TUVZ VALUES (1, 1, 1);
+INSERT INTO tbl_TUVZ VALUES (1, 1, 1), (3, 1, 0);
 CREATE TABLE DIAGNOZ (NUM INT, idSubDIA INT, NAME TEXT);
 INSERT INTO DIAGNOZ VALUES (1, 0, 'здоров'), (1, 1, 'I группа');
 CREATE TABLE tbl_DIA (NUM INT, DIA INT, idSubDIA INT);
-INSERT INTO tbl_DIA VALUES (1, 1, 1);
+INSERT INTO tbl_DIA VALUES (1, 1, 1), (3, 1, 0);
 CREATE TABLE S_SPEC_VUZ (Kvalific TEXT);
 INSERT INTO S_SPEC_VUZ VALUES ('инженер'), ('экономист'), ('инженер');
 CREATE TABLE S_Protokol (Номер_п INT, Дата_п DATETIME);
@@ -194,7 +194,22 @@ CREATE TABLE search_Query_Items (QueryId INT, Item0 TEXT, Item1 TEXT, Item2 TEXT
             Assert.Equal(2, kart.Rows[0].GetChildRows("FAMILY").Length);
             Assert.Equal("учитель", kart.Rows[0].GetChildRows("MOTHER")[0]["NAME"]);
             Assert.Equal("врач", kart.Rows[1].GetChildRows("FATHER")[0]["NAME"]);
+            Assert.Empty(kart.Rows[1].GetChildRows("VUVZ"));
             Assert.Empty(kart.Rows[1].GetChildRows("SubDIA"));
+        }
+
+        [Fact]
+        public void DsSearchResult_FailingQueriesGiveErrorRows()
+        {
+            Manager.Instance.DeleteQuery("DROP TABLE tbl_FATHER");
+            DataTable kart = Manager.Instance.dsSearchResult(Boys).Tables["tbl_KART"];
+            Assert.Contains("tbl_FATHER", kart.Rows[2]["Error"].ToString());
+            Assert.Equal("гимназия", kart.Rows[0].GetChildRows("VUVZ")[0]["NAME"]);
+
+            Manager.Instance.DeleteQuery("DROP TABLE KART");
+            kart = Manager.Instance.dsSearchResult(Boys).Tables["tbl_KART"];
+            Assert.Equal(8, kart.Rows.Count);
+            Assert.Contains("KART", kart.Rows[7]["Error"].ToString());
         }
 
         [Fact]
