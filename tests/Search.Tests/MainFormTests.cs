@@ -78,12 +78,17 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
             timer.Start();
         }
 
-        // Closes the result window once the message box that its loading raised is answered.
-        static void CloseLater()
+        // Closes the result window once the message box that its loading raised is answered, after handing it to look.
+        static void CloseLater(Action<Form> look = null)
         {
             Form result = Application.OpenForms.OfType<frmSearchResult>().Last();
             System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 };
-            timer.Tick += delegate { timer.Dispose(); result.Close(); };
+            timer.Tick += delegate
+            {
+                timer.Dispose();
+                try { if (look != null) look(result); } catch (Exception e) { failure = failure ?? e; }
+                result.Close();
+            };
             timer.Start();
         }
 
@@ -230,6 +235,7 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
                 Add(form, OD1, "Фамилия", 0, "Иванов");
                 Add(form, OD1, "Отчество", 6);
                 Add(form, OD1, "Имя", 0);
+                Add(form, OD1, "Дата рождения", 0, "0105");
                 Assert.Equal(2, lines.Items.Count);
                 Assert.Equal(new[] { "Фамилия", "=", "Иванов" }, lines.Items[0].SubItems.Cast<ListViewItem.ListViewSubItem>().Skip(1).Take(3).Select(s => s.Text));
                 Assert.Equal("пусто", lines.Items[1].SubItems[2].Text);
@@ -253,9 +259,13 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
                 Assert.Contains("Введите параметры для поиска!", message);
                 Add(form, OD1, "Фамилия", 1, "Петров");
                 Add(form, OD1, "Дата рождения", 0, "01051990");
+                Pick(form, OD1, "Имя");
+                F<ComboBox>(form, "cmbOperation").SelectedIndex = 6;
                 string count = null;
                 Assert.Equal(new[] { "Иванов" }, Search(form, r => count = F<Label>(r, "lblCount").Text));
                 Assert.Equal("Найдено записей : 1", count);
+                F<Button>(form, "btnPlus").PerformClick();
+                Assert.Equal("Имя", F<ListView>(form, "listView1").Items[2].SubItems[1].Text);
             });
         }
 
@@ -290,7 +300,7 @@ INSERT INTO Т_РАБОТА VALUES (1, 2012, 'Завод', 'Инженер', 1, 
                 MainForm form = Open();
                 Add(form, OD1, "Фамилия", 0, "Иванов");
                 string message = null;
-                Next(box => { message = Message(box); CloseLater(); });
+                Next(box => { message = Message(box); CloseLater(result => Menu(result, "mnuExcel")); });
                 F<Button>(form, "btnOK").PerformClick();
                 Assert.Contains("старую версию базы данных", message);
             });

@@ -296,7 +296,8 @@ namespace Search
         #region dateValue_LostFocus
         private void dateValue_LostFocus(object sender, System.EventArgs e)
         {
-            _sqlItems.ValueText = dateValue.Text;
+            DateTime date;
+            _sqlItems.ValueText = DateTime.TryParse(dateValue.Text, out date) ? dateValue.Text : null;
         }
         #endregion
         
@@ -488,11 +489,11 @@ t.Год_ок_а AS [Год окончания аспирантуры], t.Кар
            
             foreach (ListViewItem item in listView1.Items)
             {
-                _sqlItems = new sqlItems();
-                _sqlItems.FieldText = item.SubItems[1].Text;
-                _sqlItems.OperationText = item.SubItems[2].Text;
-                _sqlItems.ValueText = item.SubItems[3].Text;
-                _parameter.Add(_sqlItems);
+                sqlItems parameter = new sqlItems();
+                parameter.FieldText = item.SubItems[1].Text;
+                parameter.OperationText = item.SubItems[2].Text;
+                parameter.ValueText = item.SubItems[3].Text;
+                _parameter.Add(parameter);
 
                 #region формирование SQL параметров    
 
@@ -541,6 +542,7 @@ AND ( r.Р_Обл=obl.OB)) AS [Область работы],
             {
                 _frmSearchResult = new frmSearchResult(this);
                 _frmSearchResult.ShowDialog();
+                _frmSearchResult.Dispose();
             }
             else
                 MessageBox.Show("Введите параметры для поиска!", "Внимание", MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -562,6 +564,7 @@ AND ( r.Р_Обл=obl.OB)) AS [Область работы],
             frmSettingsDB frm = new frmSettingsDB();
             frm.ControlUpdate += new System.EventHandler(derivedTreeCombo_Update);
             frm.ShowDialog();
+            frm.Dispose();
         }
         #endregion mnuTools
 

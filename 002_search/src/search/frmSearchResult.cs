@@ -65,6 +65,8 @@ namespace Search
             }
             else
             {
+                // The grid stays unbound, so there is nothing to export to Excel.
+                mnuExcel.Enabled = false;
                 // Only the last row's error text survives the loop and is shown.
                 foreach (DataRow row in _dt.Rows)
                 {
