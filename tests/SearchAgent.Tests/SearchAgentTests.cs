@@ -71,7 +71,7 @@ namespace SearchAgent.Tests
         {
             Run("\n", "-index");
 
-            string output = Run("lake\ny\nwall\nBeijing\nLaoli\n\nnever read\n");
+            string output = Run("lake\ny\n\"wall\nwall\nBeijing\nLaoli\n\nnever read\n");
 
             Assert.Contains("12 total matching documents", output);
             Assert.Equal(1, Count(output, "more (y/n) ?"));
@@ -79,7 +79,8 @@ namespace SearchAgent.Tests
                 Assert.Equal(1, Count(output, "相册编号:" + id + Environment.NewLine));
             Assert.Equal(3, Count(output, "1 total matching documents"));
             Assert.Equal(3, Count(output, "相册编号:13" + Environment.NewLine));
-            Assert.Equal(5, Count(output, "Query:"));
+            Assert.Equal(1, Count(output, "caught a Lucene.Net.QueryParsers.Classic.ParseException"));
+            Assert.Equal(6, Count(output, "Query:"));
         }
     }
 }

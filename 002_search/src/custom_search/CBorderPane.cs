@@ -8,7 +8,7 @@ namespace custom_search
 	{
 		#region private fields
 				
-		private const string LISTVIEW_TEMPLATE_CTRL = "mototrbocps.ListViewTemplate";
+		private const string LISTVIEW_TEMPLATE_CTRL = "custom_search.ListViewTemplate";
 		private int borderDoubleWidth = (BORDER_WIDTH * 2);
 		private const int BORDER_WIDTH = 3;
 		private const int COLUMN_WIDTH = 250;		
@@ -53,7 +53,7 @@ namespace custom_search
 								int colWidth = childCtrl.Width / (listVCnt + 1);
 								for (index = 0; index < listVCnt - 2; index++)
 								{
-									((ListViewTemplate)childCtrl).Columns[index].Width = ((ListViewTemplate)childCtrl).Columns[0].Width;
+									((ListViewTemplate)childCtrl).Columns[index].Width = colWidth;
 								}
 								((ListViewTemplate)childCtrl).Invalidate();
 							}

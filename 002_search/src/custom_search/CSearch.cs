@@ -257,7 +257,7 @@ namespace custom_search
 			}
 			catch (Exception ex)
 			{
-				ex.ToString();
+				CCustomException.Rethrow(ex);
 			}
 		}
 
@@ -349,9 +349,8 @@ namespace custom_search
           
           //Assign values of report header.
           string lblTitle = resourceManager.GetString(LBL_CONTROL_TITLE);
-          // Only the entity &amp; becomes a doubled ampersand here, so a search value holding it
-          // shows as one literal & in the Label.
-          string srcText = this.SearchEngine.SearchValue.Replace(AMPPERCENT_XML, AMPPERCENT+AMPPERCENT);
+          // Doubles every &, so a search value holding it shows as one literal & in the Label.
+          string srcText = this.SearchEngine.SearchValue.Replace(AMPPERCENT, AMPPERCENT+AMPPERCENT);
           lblTitle = lblTitle.Replace(REPLACE_CHAR1,srcText);
           lblTitle = lblTitle.Replace(REPLACE_CHAR2,viewName);
           lblTitle = lblTitle.Replace(REPLACE_CHAR3,currentArchive.Text);
@@ -475,6 +474,7 @@ namespace custom_search
             {
 								SetListViewTypeList(viewName);
 						}
+          this.listView.ResumeLayout();
           return;
         }   
         else
@@ -507,11 +507,11 @@ namespace custom_search
 					fi.treeNodeTag = ((TreeNode)selectedNode).Tag.ToString();
         	LoadData(fi,selectedNode,false);
         }
-        this.ResumeLayout();
+        this.listView.ResumeLayout();
     }
     catch(Exception ex)
     {
-      this.ResumeLayout();
+      this.listView.ResumeLayout();
       if(!CCustomException.CheckErrorIDExsists(ex))
       {
         ex.Source = 1665u.ToString()+"|"+ex.Source;

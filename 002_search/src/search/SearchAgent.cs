@@ -47,7 +47,16 @@ namespace Search
 
                 if (!String.IsNullOrEmpty(line))
                 {
-                    Query query = parser.Parse(line);
+                    Query query;
+                    try
+                    {
+                        query = parser.Parse(line);
+                    }
+                    catch (ParseException e)
+                    {
+                        Console.Out.WriteLine(" caught a " + e.GetType() + "\n with message: " + e.Message);
+                        continue;
+                    }
                     Console.Out.WriteLine("Searching for: " + query.ToString());
 
                     ScoreDoc[] hits = searcher.Search(query, int.MaxValue).ScoreDocs;
@@ -80,7 +89,7 @@ namespace Search
                         {
                             Console.Out.Write("more (y/n) ? ");
                             line = Console.ReadLine();
-                            if (line.Length == 0 || line[0] == 'n')
+                            if (String.IsNullOrEmpty(line) || line[0] == 'n')
                             {
                                 break;
                             }
@@ -153,7 +162,7 @@ namespace Search
             stb.AppendFormat(ITEM, user.WaistLine);
 
             doc.Add(new Field("AlbumId", album.AlbumId.ToString(), Field.Store.YES, Field.Index.NO));
-            doc.Add(new Field("Contents", stb.ToString(), Field.Store.NO, Field.Index.ANALYZED));
+            doc.Add(new Field("Contents", stb.ToString(), Field.Store.YES, Field.Index.ANALYZED));
             return doc;
         }
     }
