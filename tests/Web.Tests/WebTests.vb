@@ -146,6 +146,7 @@ Public Class WebTests
 		browser.Post("", "", "", "__EVENTTARGET", browser.Link("BookName"))
 		Assert.Equal("Poems|Lee|Lit|3", browser.Rows()(0))
 		browser.Post("", "", "", "__EVENTTARGET", browser.Link("&gt;"))
+		Assert.Equal({"Book 02|Auth|S|5", "Book 01|Auth|S|4"}, browser.Rows())
 		browser.Post("", "", "Net", "SearchBtn", "Search")
 		Assert.Equal({"O'Reilly Basics|Tim O'Brien|Net|1", "C# Guide|Jones|Net|2"}, browser.Rows())
 	End Sub

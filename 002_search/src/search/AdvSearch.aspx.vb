@@ -60,7 +60,7 @@ Public Class AdvSearch
 		If Not (Session("sqlstr") Is Nothing) Then
 			sqlstr = CType(Session("sqlstr"), String)
 			mydbc = New DBController
-			mydbc.BindDBGrd(sqlstr, ResultGrid)
+			mydbc.BindDBGrd(sqlstr, ResultGrid, ViewState("sortexp"))
 			Session("sqlstr") = sqlstr
 		End If
 	End Sub

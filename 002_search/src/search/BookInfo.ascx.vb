@@ -42,14 +42,17 @@ Public Class BookInfo
 		Dim mydbc As DBController
 		Dim dreader As SqlDataReader
 		mydbc = New DBController
-		dreader = mydbc.ExecReaderSql("select * from BookInfo where BookID=" & CLng(BookID))
-		If dreader.Read Then
-			lbBookName.Text = dreader("BookName")
-			lbBookAuthor.Text = dreader("BookAuthor")
-			lbPubName.Text = dreader("content")
-			lbSeries.Text = dreader("Series")
-		End If
-		mydbc.Close()
+		Try
+			dreader = mydbc.ExecReaderSql("select * from BookInfo where BookID=" & CLng(BookID))
+			If dreader.Read Then
+				lbBookName.Text = dreader("BookName")
+				lbBookAuthor.Text = dreader("BookAuthor")
+				lbPubName.Text = dreader("content")
+				lbSeries.Text = dreader("Series")
+			End If
+		Finally
+			mydbc.Close()
+		End Try
 	End Sub
 
 End Class

@@ -38,9 +38,12 @@ Namespace search
 				myConn.Open()
 			End If
 			myCmd = New SqlCommand(sqlstr, myConn)
-			myCmd.ExecuteNonQuery()
-			myCmd.Dispose()
-			Close()
+			Try
+				myCmd.ExecuteNonQuery()
+			Finally
+				myCmd.Dispose()
+				Close()
+			End Try
 		End Sub
 
 		Public Function ExecReaderSql(ByVal sqlstr As String) As SqlDataReader
@@ -66,6 +69,8 @@ Namespace search
 
 			myDBGrd.DataSource = ds.Tables(0).DefaultView
 			myDBGrd.DataBind()
+
+			Me.Close()
 		End Sub
 
 		 '绑定DBGrid
@@ -81,6 +86,8 @@ Namespace search
 			DvMain.Sort = SortExp
 			myDBGrd.DataSource = DvMain
 			myDBGrd.DataBind()
+
+			Me.Close()
 		End Sub
 
 		'绑定ListBox
@@ -93,6 +100,8 @@ Namespace search
 			DvMain = ds.Tables(0).DefaultView
 			myListBox.DataSource = DvMain
 			myListBox.DataBind()
+
+			Me.Close()
 		End Sub
 
 		'绑定DrpDownList
@@ -127,7 +136,11 @@ Namespace search
 			myCmd.Parameters.Add(New SqlParameter("@UserID", Userstr.Trim))
 			myAdapter = New SqlDataAdapter(myCmd)
 			ds = New DataSet
-			myAdapter.Fill(ds)
+			Try
+				myAdapter.Fill(ds)
+			Finally
+				Me.Close()
+			End Try
 			If ds.Tables(0).Rows.Count = 0 Then
 				Me.Close()
 				Return -1

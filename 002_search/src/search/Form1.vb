@@ -24,6 +24,7 @@ Public Class Form1
                         База_данных9DataSet.таблица_товара.Clear()
                         Таблица_товараTableAdapter.Fill(База_данных9DataSet.таблица_товара)
                     End If
+                    Form.Dispose()
                 End If
             End If
         End If

@@ -39,6 +39,7 @@ Public Class FormSearch
                         Me.База_данных9DataSet.таблица_товара.Clear()
                         Таблица_товараTableAdapter.Fill(Me.База_данных9DataSet.таблица_товара)
                     End If
+                    FormAddNew_.Dispose()
                 End If
                 ListBoxDataBase.ClearSelected()
             Else
