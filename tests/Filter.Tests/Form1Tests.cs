@@ -137,6 +137,11 @@ namespace Filter.Tests
 				C<DomainUpDown>(form, "qishu").Text = "2000";
 				Click(form, "button3");
 				Assert.Equal(new[] { "111=01-7-54", "122=01-7-54", "333=01-7-54" }, Rows(form));
+
+				// a ranking line without '-' is one group of its own
+				C<TextBox>(form, "sortsData").Text = ranking + "\r\n[5830129746]";
+				Click(form, "button3");
+				Assert.Equal(new[] { "111=01-7-54", "122=58" }, Rows(form));
 				form.Dispose();
 			});
 		}
@@ -205,6 +210,57 @@ namespace Filter.Tests
 				Assert.Equal("4,7,9,8,6,5,3,2,10,1", form.sortDataDealWith(places, "0"));
 				Assert.Equal("0,9,8,7,6,5,4,3,2,10,1", form.sortDataDealWith(new[] { "0" }, "0"));
 				Assert.Equal("", form.sortDataDealWith(null, "0"));
+				form.Dispose();
+			});
+		}
+
+		// The helpers in filter.common are internal to filter.exe.
+		static object Call(string type, string method, params object[] args)
+		{
+			Type t = typeof(Form1).Assembly.GetType("filter.common." + type);
+			return t.GetMethod(method).Invoke(Activator.CreateInstance(t), args);
+		}
+
+		[Fact]
+		public void SetFormControlsValFillsAListBoxThatGetFormControlsValReadsBack()
+		{
+			Sta(() =>
+			{
+				Form form = new Form();
+				form.Controls.Add(new ListBox { Name = "gldata" });
+				form.Show();
+				Call("filtercom", "setFormControlsVal", form, "gldata", "123 456 ");
+				Assert.Equal("123 456", Call("filtercom", "getFormControlsVal", form, "gldata"));
+				form.Dispose();
+			});
+		}
+
+		[Fact]
+		public void MoreSortsTalliesDataWithAnEmptyEntryAndNoData()
+		{
+			string[] tally = (string[])Call("funclass", "moreSorts", new[] { "123", "" }, "0");
+			Assert.StartsWith("===========2===========|胆码:321", tally[0]);
+			Assert.Equal(new string[2], Call("funclass", "moreSorts", new string[0], "0"));
+		}
+
+		[Fact]
+		public void InvertSelectionUnticksACellTickedByClicking()
+		{
+			Sta(() =>
+			{
+				Form form = new Form();
+				TabControl tabs = new TabControl { Name = "tabs" };
+				TabPage page = new TabPage();
+				DataGridView grid = new DataGridView { AllowUserToAddRows = false };
+				grid.Columns.Add(new DataGridViewCheckBoxColumn());
+				page.Controls.Add(grid);
+				tabs.TabPages.Add(page);
+				form.Controls.Add(tabs);
+				form.Show();
+				grid.Rows.Add(true);
+				grid.Rows.Add("False");
+				Call("funclass", "tabpageSelAllAnti", form, "tabs", "0");
+				Assert.Equal(new object[] { "False", "True" }, grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[0].Value).ToArray());
 				form.Dispose();
 			});
 		}

@@ -496,6 +496,8 @@ namespace search
 						//分组
 						if(wrdate.IndexOf("-")>=0){
 							myW = wrdate.Split(new char[]{'-'});
+						}else{
+							myW = new string[]{wrdate};
 						}
 						// The spec is split on '-' into one part per group, so ws[j] must exist
 						// for every group j. Within a part, commas separate picks and "a|b" is an
@@ -658,6 +660,8 @@ namespace search
 						//分组
 						if(rdate.IndexOf("-")>=0){
 							myW = rdate.Split(new char[]{'-'});
+						}else{
+							myW = new string[]{rdate};
 						}
 						//循环对比
 						for(int j=0;j<tval.Count;j++){

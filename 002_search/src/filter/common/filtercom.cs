@@ -164,6 +164,7 @@ namespace filter.common
                     else if (conitem is Panel)
                     {
                         ((Panel)conitem).BackColor = ColorTranslator.FromHtml((string)valData["panel_tzurl"]);
+                        ((Panel)conitem).Paint -= new System.Windows.Forms.PaintEventHandler(panel_Paint);
                         ((Panel)conitem).Paint += new System.Windows.Forms.PaintEventHandler(panel_Paint);
                         foreach (Control temp in conitem.Controls) {
                              
@@ -249,7 +250,7 @@ namespace filter.common
 
         }
 
-        void panel_Paint(object sender, PaintEventArgs e)
+        static void panel_Paint(object sender, PaintEventArgs e)
         {
             filtercom fc = new filtercom();
             fc.panelFrameColor((Panel)sender, e);
@@ -791,8 +792,8 @@ namespace filter.common
                         }
                         if (zszlfk.Equals("1"))
                         {
-                            zszlfkFilterData(form, "pcdata", rcAarry, 12);
                             setFormControlsVal(form, "pcdata", String.Join(" ", rcAarry));
+                            zszlfkFilterData(form, "pcdata", rcAarry, 12);
 
                         }
                         else
@@ -3152,6 +3153,10 @@ namespace filter.common
                     {
                         setDomainUpDownVal(form, names, val);
                     }
+                    else if (tmp is System.Windows.Forms.ListBox)
+                    {
+                        ((System.Windows.Forms.ListBox)tmp).DataSource = val.Split(new char[] { ' ' }, StringSplitOptions.RemoveEmptyEntries).ToList();
+                    }
                 }
 
 
@@ -4207,12 +4212,13 @@ namespace filter.common
                     if (item.Equals("["))
                     {
                         sumStr = item;
-                        while (item.Equals("]"))
+                        while (!item.Equals("]") && i < val.Length - 1)
                         {
                             i++;
                             item = val.Substring(i, 1);
                             sumStr += item;
                         }
+                        result.Add(sumStr);
                     }
                     else
                     {

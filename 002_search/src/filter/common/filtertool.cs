@@ -128,16 +128,19 @@ namespace filter.common
                 {
                     tmp.Clear();
                     tmp = fc.stringToList(val[i]);
-                    foreach (var item in ryLw)
+                    if (tmp.Count > 0)
                     {
-                        countTmp = (int.Parse(tmp[item[0] - 1]) * int.Parse(tmp[item[1] - 1])) % 10;
-                        if (dic.ContainsKey(countTmp.ToString()))
+                        foreach (var item in ryLw)
                         {
-                            dic[countTmp.ToString()] += 1;
-                        }
-                        else
-                        {
-                            dic.Add(countTmp.ToString(), 1);
+                            countTmp = (int.Parse(tmp[item[0] - 1]) * int.Parse(tmp[item[1] - 1])) % 10;
+                            if (dic.ContainsKey(countTmp.ToString()))
+                            {
+                                dic[countTmp.ToString()] += 1;
+                            }
+                            else
+                            {
+                                dic.Add(countTmp.ToString(), 1);
+                            }
                         }
                     }
                 }
@@ -416,14 +419,17 @@ namespace filter.common
                 {
                     tmp.Clear();
                     tmp = fc.stringToList(val[i]);
-                    countTmp = (int.Parse(tmp[w1]) + int.Parse(tmp[w2])) % 10;
-                    if (dic.ContainsKey(countTmp.ToString()))
+                    if (tmp.Count > 0)
                     {
-                        dic[countTmp.ToString()] += 1;
-                    }
-                    else
-                    {
-                        dic.Add(countTmp.ToString(), 1);
+                        countTmp = (int.Parse(tmp[w1]) + int.Parse(tmp[w2])) % 10;
+                        if (dic.ContainsKey(countTmp.ToString()))
+                        {
+                            dic[countTmp.ToString()] += 1;
+                        }
+                        else
+                        {
+                            dic.Add(countTmp.ToString(), 1);
+                        }
                     }
                 }
             }
@@ -449,14 +455,17 @@ namespace filter.common
                 {
                     tmp.Clear();
                     tmp = fc.stringToList(val[i]);
-                    countTmp = Math.Abs(int.Parse(tmp[w1]) - int.Parse(tmp[w2]));
-                    if (dic.ContainsKey(countTmp.ToString()))
+                    if (tmp.Count > 0)
                     {
-                        dic[countTmp.ToString()] += 1;
-                    }
-                    else
-                    {
-                        dic.Add(countTmp.ToString(), 1);
+                        countTmp = Math.Abs(int.Parse(tmp[w1]) - int.Parse(tmp[w2]));
+                        if (dic.ContainsKey(countTmp.ToString()))
+                        {
+                            dic[countTmp.ToString()] += 1;
+                        }
+                        else
+                        {
+                            dic.Add(countTmp.ToString(), 1);
+                        }
                     }
                 }
             }
@@ -483,14 +492,17 @@ namespace filter.common
                 {
                     tmp.Clear();
                     tmp = fc.stringToList(val[i]);
-                    countTmp = (int.Parse(tmp[w1]) * int.Parse(tmp[w2])) % 10;
-                    if (dic.ContainsKey(countTmp.ToString()))
+                    if (tmp.Count > 0)
                     {
-                        dic[countTmp.ToString()] += 1;
-                    }
-                    else
-                    {
-                        dic.Add(countTmp.ToString(), 1);
+                        countTmp = (int.Parse(tmp[w1]) * int.Parse(tmp[w2])) % 10;
+                        if (dic.ContainsKey(countTmp.ToString()))
+                        {
+                            dic[countTmp.ToString()] += 1;
+                        }
+                        else
+                        {
+                            dic.Add(countTmp.ToString(), 1);
+                        }
                     }
                 }
             }

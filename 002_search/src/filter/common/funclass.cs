@@ -337,7 +337,7 @@ namespace filter.common
 
             string[] val = new string[1001];
 
-            for (int i = 1; i <= 1000; i++)
+            for (int i = 0; i <= 1000; i++)
             {
                 val[i] = i.ToString();
             }
@@ -450,7 +450,7 @@ namespace filter.common
 
             filtercom common = new filtercom();
 
-            string result = common.HttpPost(en.loginUrl, "name=" + names + "&pwd=" + pwd );
+            string result = common.HttpPost(en.loginUrl, "name=" + Uri.EscapeDataString(names) + "&pwd=" + Uri.EscapeDataString(pwd) );
 
             d = common.jsonToList(result);
 
@@ -464,7 +464,7 @@ namespace filter.common
 
             filtercom common = new filtercom();
 
-            string result = common.HttpPost(en.registerUrl, "name=" + names + "&pwd=" + pwd + "&phone=" + phone + "&invote=" + invote + "&yzm=" + yzm);
+            string result = common.HttpPost(en.registerUrl, "name=" + Uri.EscapeDataString(names) + "&pwd=" + Uri.EscapeDataString(pwd) + "&phone=" + Uri.EscapeDataString(phone) + "&invote=" + Uri.EscapeDataString(invote) + "&yzm=" + Uri.EscapeDataString(yzm));
 
             d = common.jsonToList(result);
 
@@ -478,7 +478,7 @@ namespace filter.common
 
             filtercom common = new filtercom();
 
-            string result = common.HttpPost(en.yzmUrl, "phone=" + phone);
+            string result = common.HttpPost(en.yzmUrl, "phone=" + Uri.EscapeDataString(phone));
 
             d = common.jsonToList(result);
 
@@ -497,6 +497,7 @@ namespace filter.common
                 StreamReader sr = new StreamReader(openFile.FileName);
 
                 String linestr = sr.ReadToEnd();
+                sr.Close();
 
                 strAll[0] = linestr;
                 strAll[1] = openFile.SafeFileName;
@@ -515,7 +516,7 @@ namespace filter.common
 
                 if (saveFile.ShowDialog() == DialogResult.OK)
                 {
-                    StreamWriter sw = new StreamWriter(saveFile.FileName, true);
+                    StreamWriter sw = new StreamWriter(saveFile.FileName, false);
                     sw.Write(val);
                     sw.Close();
                 }
@@ -1021,7 +1022,7 @@ namespace filter.common
             string[] reVal = new string[2];
 
             //号码位数
-            string bitNum = val[0].Length.ToString();
+            string bitNum = val.Length != 0 ? val[0].Length.ToString() : "";
 
             //出现次数
             Dictionary<string, int> vRule = new Dictionary<string, int>();
@@ -1935,7 +1936,7 @@ namespace filter.common
                             }
                             else
                             {
-                                if (DataGv.Rows[a].Cells[0].Value.Equals("True"))
+                                if (DataGv.Rows[a].Cells[0].Value.ToString().Equals("True"))
                                 {
                                     DataGv.Rows[a].Cells[0].Value = "False";
                                 }
