@@ -388,8 +388,7 @@ namespace Search.BusinessLayer
         /// </summary>
         public int DeleteQuery(string query)
         {
-            int rez = DataGateWay.Instance.OleDbExecuteNonQuery(query, null);
-            return rez;
+            return DataGateWay.Instance.OleDbExecuteNonQuery(query, null);
         }
 
         /// <summary>
@@ -397,8 +396,7 @@ namespace Search.BusinessLayer
         /// </summary>
         public int CountRecords(string query)
         {
-            int rez = int.Parse((DataGateWay.Instance.OleDbExecuteScalar(query)).ToString());
-            return rez;
+            return int.Parse((DataGateWay.Instance.OleDbExecuteScalar(query)).ToString());
         }
         #endregion
     }

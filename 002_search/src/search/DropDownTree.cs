@@ -38,7 +38,7 @@ namespace Search
             base.OnAfterSelect(e);
             if (ValueChanged != null && e.Node.Nodes.Count == 0)
             {
-                ValueChanged(this, new DropDownValueChangedEventArgs((TreeNode)e.Node));
+                ValueChanged(this, new DropDownValueChangedEventArgs(e.Node));
             }
         }
 
