@@ -12,7 +12,7 @@ using Xunit;
 
 namespace CustomSearch.Tests
 {
-	// Runs the jobs of the custom_search library through CSearch as a form hosts it (under Xvfb).
+	// Runs the custom_search library through CSearch as a form hosts it (under Xvfb).
 	public class CSearchTests : IDisposable
 	{
 		private const string SEARCH_CONTENT = "<SEARCH>" +

@@ -386,7 +386,7 @@ namespace custom_search
          // error id, then rethrows through CCustomException.
          if(!CCustomException.CheckErrorIDExsists(ex))
          {
-           ex.Source = 1665u.ToString()+"|"+ex.Source;
+           ex.Source = 1665u.ToString()+PIPE+ex.Source;
          }
          CCustomException.Rethrow(ex);
        }
@@ -468,7 +468,7 @@ namespace custom_search
 						// The text pass adds the start node itself only when its tag equals this
 						// value. That is always true here, so the start node is judged by its text
 						// alone.
-						fi.treeNodeTag = ((TreeNode)selectedNode).Tag.ToString();
+						fi.treeNodeTag = selectedNode.Tag.ToString();
             LoadData(fi,selectedNode,false);
             if(listView.Items.Count <= 0)
             {
@@ -504,7 +504,7 @@ namespace custom_search
 				  // fi is a struct passed by value, clearing inside LoadData never reaches this
 				  // copy.
 				  ReInitStructMember(ref fi);
-					fi.treeNodeTag = ((TreeNode)selectedNode).Tag.ToString();
+					fi.treeNodeTag = selectedNode.Tag.ToString();
         	LoadData(fi,selectedNode,false);
         }
         this.listView.ResumeLayout();
@@ -514,7 +514,7 @@ namespace custom_search
       this.listView.ResumeLayout();
       if(!CCustomException.CheckErrorIDExsists(ex))
       {
-        ex.Source = 1665u.ToString()+"|"+ex.Source;
+        ex.Source = 1665u.ToString()+PIPE+ex.Source;
       }
       CCustomException.Rethrow(ex);
     }
@@ -529,7 +529,7 @@ namespace custom_search
     {
         if(searchByTag)
         {
-            if(((TreeNode)rootNode).Tag.ToString() == fi.treeNodeTag)
+            if(rootNode.Tag.ToString() == fi.treeNodeTag)
 			{
                 AddToTheList(fi,rootNode);
                 return;
@@ -538,9 +538,9 @@ namespace custom_search
 
         if(!searchByTag)
 		{
-             if(((TreeNode)rootNode).Tag.ToString() == fi.treeNodeTag)
+             if(rootNode.Tag.ToString() == fi.treeNodeTag)
 			 {
-                    string nodeText = ((TreeNode)rootNode).Text.ToUpper();
+                    string nodeText = rootNode.Text.ToUpper();
                     string srcText = searchEngn.SearchValue.ToUpper();
                     // Case-insensitive containment: both strings are upper-cased, so "Pump"
                     // matches "um". An empty search value matches every node because IndexOf of an
@@ -559,23 +559,23 @@ namespace custom_search
         {
             bool lastNodeReached = false;
             //Condition to get the tree node.
-            string nodeText            = ((TreeNode)nextNode).Text.ToUpper();
+            string nodeText            = nextNode.Text.ToUpper();
             string srcText             = searchEngn.SearchValue.ToUpper();
-            if(searchByTag && ((TreeNode)nextNode).Tag.ToString() == fi.treeNodeTag)
+            if(searchByTag && nextNode.Tag.ToString() == fi.treeNodeTag)
             {
                 AddToTheList(fi,nextNode);
-                if(((TreeNode)nextNode).Nodes.Count > 0)
+                if(nextNode.Nodes.Count > 0)
                 {
                     currentNode = nextNode;
-                    nextNode = (CustomTreeNode)(((TreeNode)nextNode).FirstNode);
+                    nextNode = (CustomTreeNode)(nextNode.FirstNode);
                     continue;
                 }
                 else
                 {
-                    if(nextNode == ((TreeNode)currentNode).LastNode)
+                    if(nextNode == currentNode.LastNode)
                         lastNodeReached = true;
                     else
-                        nextNode = (CustomTreeNode) ((TreeNode)nextNode).NextNode;
+                        nextNode = (CustomTreeNode) nextNode.NextNode;
                 }
             }
             else if(!searchByTag && nodeText.IndexOf(srcText) >= 0)
@@ -585,32 +585,32 @@ namespace custom_search
                   // Text-mode rows get an empty label and control id because fi was cleared just
                   // above.
                   AddToTheList(fi,nextNode);
-                  if(((TreeNode)nextNode).Nodes.Count > 0)
+                  if(nextNode.Nodes.Count > 0)
                   {
                     currentNode = nextNode;
-                    nextNode = (CustomTreeNode)(((TreeNode)nextNode).FirstNode);
+                    nextNode = (CustomTreeNode)(nextNode.FirstNode);
                     continue;
                   }
                   else
                   {
-                    if(nextNode == ((TreeNode)currentNode).LastNode)
+                    if(nextNode == currentNode.LastNode)
                       lastNodeReached = true;
                     else
-                      nextNode = (CustomTreeNode) ((TreeNode)nextNode).NextNode;
+                      nextNode = (CustomTreeNode) nextNode.NextNode;
                   }
             }
-            else if(((TreeNode)nextNode).Nodes.Count > 0)
+            else if(nextNode.Nodes.Count > 0)
             {
                 currentNode = nextNode;
-                nextNode = (CustomTreeNode)(((TreeNode)nextNode).FirstNode);
+                nextNode = (CustomTreeNode)(nextNode.FirstNode);
                 continue;
             }
             else
             {
-                if(nextNode == ((TreeNode)currentNode).LastNode)
+                if(nextNode == currentNode.LastNode)
                     lastNodeReached = true;
                 else
-                    nextNode = (CustomTreeNode) ((TreeNode)nextNode).NextNode;
+                    nextNode = (CustomTreeNode) nextNode.NextNode;
             }   
 
             // Each climbing step makes the finished parent the new nextNode; reaching rootNode's
@@ -620,18 +620,18 @@ namespace custom_search
             if(lastNodeReached)
             {
                 //Process Next Node, if final node is reached.
-                while(nextNode != currentNode && nextNode == ((TreeNode)currentNode).LastNode)
+                while(nextNode != currentNode && nextNode == currentNode.LastNode)
                 {
-                    if(nextNode ==(CustomTreeNode)((TreeNode)rootNode).LastNode)
+                    if(nextNode ==(CustomTreeNode)rootNode.LastNode)
                     {
                         return;
                     }
                     nextNode = currentNode;
-                    currentNode = (CustomTreeNode)(((TreeNode)currentNode).Parent);
+                    currentNode = (CustomTreeNode)(currentNode.Parent);
                 }
                 if(nextNode != currentNode)
                     //Reset the next nodes.
-                    nextNode = (CustomTreeNode)(((TreeNode)nextNode).NextNode);
+                    nextNode = (CustomTreeNode)(nextNode.NextNode);
             }
         }
     }
@@ -647,10 +647,10 @@ namespace custom_search
 			fldLabel = fldLabel.Replace(LESSTHAN_XML,LESSTHAN);
 			fldLabel = fldLabel.Replace(GREATERTHAN_XML,GREATERTHAN);
 			CListViewItem lvi = new CListViewItem();
-			lvi.Text         = ((TreeNode)tn).Text;
+			lvi.Text         = tn.Text;
 			lvi.SubItems.Add(fldLabel);
 			lvi.ControlId    = fi.fieldIdId;
-			lvi.TreeNodeTag  = ((TreeNode)tn).Tag.ToString();
+			lvi.TreeNodeTag  = tn.Tag.ToString();
 			lvi.Tag          = tn.ID;
 			this.listView.Items.Add(lvi);
 		}
@@ -747,7 +747,7 @@ namespace custom_search
 			{
 				if(!CCustomException.CheckErrorIDExsists(ex))
 				{
-					ex.Source = 1637u.ToString()+"|"+ex.Source;
+					ex.Source = 1637u.ToString()+PIPE+ex.Source;
 				}
 				CCustomException.Rethrow(ex);
 			}
