@@ -668,7 +668,7 @@ namespace filter.common
                     for (int i = 0; i < dataArr.Length; i++)
                     {
                         bName = names + "_" + dataArr[i];
-                        Control myControl = (Control)forms.Controls.Find(bName, true)[0];
+                        Control myControl = forms.Controls.Find(bName, true)[0];
 
                         System.Windows.Forms.CheckBox checkBoxObject = (CheckBox)myControl;
                         checkBoxObject.Checked = true;
