@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of FormSearch and FormAddNew on a database made from the shipped schema.
+''' FormSearch and FormAddNew on a database made from the shipped schema.
 ''' </summary>
 Public Class FormSearchTests
     Implements IDisposable

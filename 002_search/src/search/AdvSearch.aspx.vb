@@ -123,9 +123,9 @@ Public Class AdvSearch
 			mychck = CType(ResultGrid.Items(i).FindControl("ChckBox"), CheckBox)
 			If mychck.Checked Then
 				If Not IDList = "" Then
-					IDList += "_" & CType(ResultGrid.Items(i), TableRow).Cells(4).Text
+					IDList += "_" & ResultGrid.Items(i).Cells(4).Text
 				Else
-					IDList += CType(ResultGrid.Items(i), TableRow).Cells(4).Text
+					IDList += ResultGrid.Items(i).Cells(4).Text
 				End If
 			End If
 		Next

@@ -11,7 +11,7 @@ Public Class Form1
             ' FindString matches by prefix, ignoring case, and returns the first match in the
             ' sorted list, or -1 when none matches.
             Dim index As Integer = ListBox1.FindString(Temp)
-            If index <> -1 Then
+            If index <> ListBox.NoMatches Then
                 ListBox1.SelectedIndex = index
 
             Else

@@ -28,7 +28,7 @@ Public Class FormSearch
             ' none matches.
             Dim IndexString = ListBoxDataBase.FindString(TextBoxSearchWordText)
 
-            If IndexString = -1 Then
+            If IndexString = ListBox.NoMatches Then
                 If MsgBox("Товар відсутній в базі даних !" & vbLf & "Додати?", _
                           MsgBoxStyle.YesNo + MsgBoxStyle.Information + MsgBoxStyle.DefaultButton2, "Повідомлення") = MsgBoxResult.Yes Then
                     Dim FormAddNew_ As New FormAddNew()
